@@ -38,6 +38,7 @@ Public Class Form1
     Dim eflashbits1 As Byte
     Dim eflashbits2 As Byte
     Dim retries As Byte
+    Dim pollThread As Thread
 
     Private WithEvents Serialport As System.IO.Ports.SerialPort
 
@@ -165,6 +166,14 @@ Public Class Form1
                 End With
                 SerialPort1.Open()
 
+                ' Mono's SerialPort never raises DataReceived, so there a thread calls the handler
+                ' while bytes are waiting. One thread serves every connection.
+                If Type.GetType("Mono.Runtime") IsNot Nothing AndAlso (pollThread Is Nothing OrElse Not pollThread.IsAlive) Then
+                    pollThread = New Thread(AddressOf pollserialport)
+                    pollThread.IsBackground = True
+                    pollThread.Start()
+                End If
+
                 cbbCOMPorts.Enabled = False
                 btnConnect.Text = "Disconnect"
                 btnStartCapture.Enabled = True
@@ -197,6 +206,20 @@ Public Class Form1
 
     Private Sub closeserialport()
         SerialPort1.Close()
+    End Sub
+
+    Private Sub pollserialport()
+        Try
+            While SerialPort1.IsOpen
+                If SerialPort1.BytesToRead > 0 Then
+                    DataReceived(SerialPort1, Nothing)
+                Else
+                    Thread.Sleep(1)
+                End If
+            End While
+        Catch ex As Exception
+            ' The port was closed between IsOpen and BytesToRead.
+        End Try
     End Sub
 
     Private Sub DataReceived(ByVal sender As Object, ByVal e As System.IO.Ports.SerialDataReceivedEventArgs) Handles SerialPort1.DataReceived
