@@ -4,16 +4,9 @@
 ''' </summary>
 Public Class LinkTests
 
-    ''' <summary>
-    ''' Readings 0 to 69 in bar and C, each value exact in two decimals.
-    ''' </summary>
-    Shared Function Readings() As String()
-        Return Enumerable.Range(0, 70).Select(Function(i) String.Format("2026-03-14 10:{0:00}:{1:00} {2}.250 {2}.500 {2}.75 {2}.25", i \ 60, i Mod 60, i)).ToArray()
-    End Function
-
     <Fact>
     Public Sub ListPorts_ShowsTheLinkAndEnablesConnect()
-        Using link As New LoggerLink(Readings())
+        Using link As New LoggerLink(LoggerLink.Readings())
             link.ListPorts()
             Assert.Contains(LoggerLink.PortName, link.Form.cbbCOMPorts.Items.Cast(Of String)())
             Assert.True(link.Form.btnConnect.Enabled)
@@ -22,7 +15,7 @@ Public Class LinkTests
 
     <Fact>
     Public Sub ConnectAndDisconnect_OpenAndCloseThePort()
-        Using link As New LoggerLink(Readings())
+        Using link As New LoggerLink(LoggerLink.Readings())
             link.Connect()
             Assert.Equal("Disconnect", link.Form.btnConnect.Text)
             Assert.True(link.Form.btnStartCapture.Enabled)
@@ -40,11 +33,9 @@ Public Class LinkTests
     <InlineData(True, 2, 2048)>
     <InlineData(False, 9, 1152)>
     Public Sub Download_WritesARowPerBlockAndCompletes(ByVal xmodem1k As Boolean, ByVal frames As Integer, ByVal bytes As Integer)
-        Using link As New LoggerLink(Readings())
-            link.Connect()
+        Using link As New LoggerLink(LoggerLink.Readings())
             link.Form.chkXmodemType.Checked = xmodem1k
-            link.StartCapture()
-            LoggerLink.WaitFor(Function() link.Form.lblComplete.Text = "COMPLETE", 20, "COMPLETE")
+            link.Download()
 
             Dim lines() As String = link.Csv_lines()
             Assert.Equal(71, lines.Length)
@@ -55,6 +46,10 @@ Public Class LinkTests
             Assert.Equal(If(xmodem1k, "c", "C"), Chr(link.Received_bytes()(0)))
             Assert.Equal("69.25", link.Form.lblP1.Text)
             Assert.Equal("69.75", link.Form.lblT1.Text)
+            Assert.Equal("P1(bar)", link.Form.lblLabelP1.Text)
+            Assert.Equal("P2(bar)", link.Form.lblLabelP2.Text)
+            Assert.Equal("T1(C)", link.Form.lblLabelT1.Text)
+            Assert.Equal("T2(C)", link.Form.lblLabelT2.Text)
             Assert.Equal("18.5V", link.Form.lblBattery.Text)
             Assert.Equal("1.1Kb", link.Form.lblCurrentFlash.Text)
             Assert.Equal(frames.ToString(), link.Form.lblPacketNo.Text)

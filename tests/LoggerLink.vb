@@ -37,6 +37,22 @@ Public Class LoggerLink
         Form.Show()
     End Sub
 
+    ''' <summary>
+    ''' Readings 0 to count - 1, one second apart from 2026-03-14 10:00:00, in bar and C; reading i
+    ''' is i.25, i.5, i.75 and i.25, exact in two decimals.
+    ''' </summary>
+    Public Shared Function Readings(Optional ByVal count As Integer = 70) As String()
+        Return Enumerable.Range(0, count).Select(Function(i) New DateTime(2026, 3, 14, 10, 0, 0).AddSeconds(i).ToString("yyyy-MM-dd HH:mm:ss") & String.Format(" {0}.250 {0}.500 {0}.75 {0}.25", i)).ToArray()
+    End Function
+
+    ''' <summary>
+    ''' Whether this process holds no file open on the program's end of the link.
+    ''' </summary>
+    Public Function Link_closed() As Boolean
+        Dim pty As String = New Mono.Unix.UnixSymbolicLinkInfo(PortName).ContentsPath
+        Return Not Directory.GetFiles("/proc/self/fd").Any(Function(fd) New Mono.Unix.UnixSymbolicLinkInfo(fd).ContentsPath = pty)
+    End Function
+
     Private Sub logger_output(ByVal sender As Object, ByVal e As DataReceivedEventArgs)
         SyncLock received
             If e.Data = "ready" Then
@@ -94,9 +110,10 @@ Public Class LoggerLink
     End Sub
 
     ''' <summary>
-    ''' Clicks Start Data Capture and answers the folder dialog with Folder (OK) or closes it.
+    ''' Answers the next dialog that opens over the form: its AcceptButton is clicked when accept
+    ''' is set, otherwise it is closed. Dialog_text then holds the texts that the dialog keeps.
     ''' </summary>
-    Public Sub StartCapture(Optional ByVal accept As Boolean = True)
+    Public Sub AnswerDialog(ByVal accept As Boolean)
         Dim answer As New Timer()
         answer.Interval = 200
         AddHandler answer.Tick,
@@ -104,12 +121,40 @@ Public Class LoggerLink
                 Dim dialog As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f IsNot Form)
                 If dialog IsNot Nothing Then
                     answer.Stop()
+                    Dialog_text = String.Join(" ", dialog.GetType().GetFields(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Where(Function(f) f.FieldType Is GetType(String)).Select(Function(f) f.GetValue(dialog)))
                     If accept Then dialog.AcceptButton.PerformClick() Else dialog.Close()
                 End If
             End Sub
-        Form.FolderBrowserDialog1.SelectedPath = Folder
         answer.Start()
+    End Sub
+
+    Public Dialog_text As String = ""
+
+    ''' <summary>
+    ''' Clicks Start Data Capture and answers the folder dialog with Folder (OK) or closes it.
+    ''' </summary>
+    Public Sub StartCapture(Optional ByVal accept As Boolean = True)
+        Form.FolderBrowserDialog1.SelectedPath = Folder
+        AnswerDialog(accept)
         Form.btnStartCapture.PerformClick()
+    End Sub
+
+    ''' <summary>
+    ''' Connects, starts a capture and waits until it is complete.
+    ''' </summary>
+    Public Sub Download()
+        Connect()
+        StartCapture()
+        WaitFor(Function() Form.lblComplete.Text = "COMPLETE", 20, "COMPLETE")
+    End Sub
+
+    ''' <summary>
+    ''' Ends the pty link, so that the program's end of it can no longer be opened.
+    ''' </summary>
+    Public Sub Unlink()
+        socat.Kill()
+        socat.WaitForExit()
+        File.Delete(PortName)
     End Sub
 
     ''' <summary>
@@ -120,7 +165,7 @@ Public Class LoggerLink
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        Form.Close()
+        If Not Form.IsDisposed Then Form.Close()
         Pump(0.3)
         If Not logger.HasExited Then logger.Kill()
         If Not socat.HasExited Then socat.Kill()

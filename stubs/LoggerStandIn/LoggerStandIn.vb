@@ -5,10 +5,11 @@
 ''' readings file: a 16-byte header block, then one data block per reading, padded with &amp;HFF.
 '''
 ''' Usage: mono LoggerStandIn.exe PORT READINGS [--psi] [--fahrenheit] [--battery VOLTS]
-'''        [--flash-overflow] [--bad-crc N] [--silent-after N]
+'''        [--flash-overflow] [--bad-crc N] [--bad-block N] [--silent-after N]
 ''' READINGS holds a line per reading, in bar and degrees C: "yyyy-MM-dd HH:mm:ss P1 P2 T1 T2", or
 ''' without T1 and T2 for a 12-byte block; "dead" marks a dead sensor pair (P1/T1 or P2/T2).
-''' --bad-crc N spoils the CRC of frame N the first time it is sent; --silent-after N answers
+''' --bad-crc N spoils the CRC of frame N the first time it is sent, --bad-block N the complement of
+''' its block number; --silent-after N answers
 ''' nothing once frame N is sent (0: not even the request). Each byte received is printed as
 ''' "RX n".
 ''' </summary>
@@ -17,6 +18,7 @@ Module LoggerStandIn
     Dim memory As New List(Of Byte)
     Dim block_lengths As New List(Of Integer)
     Dim bad_crc_frame As Integer = -1
+    Dim bad_block_frame As Integer = -1
     Dim silent_after As Integer = -1
 
     Sub Main(ByVal args() As String)
@@ -38,6 +40,9 @@ Module LoggerStandIn
                 Case "--bad-crc"
                     i += 1
                     bad_crc_frame = Integer.Parse(args(i))
+                Case "--bad-block"
+                    i += 1
+                    bad_block_frame = Integer.Parse(args(i))
                 Case "--silent-after"
                     i += 1
                     silent_after = Integer.Parse(args(i))
@@ -149,15 +154,17 @@ Module LoggerStandIn
             Do While frames(frame_number - 1).Count < payload_size
                 frames(frame_number - 1).Add(&HFF)
             Loop
-            Dim spoil As Boolean = (frame_number = bad_crc_frame)
+            Dim spoil_crc As Boolean = (frame_number = bad_crc_frame)
+            Dim spoil_block As Boolean = (frame_number = bad_block_frame)
             If frame_number > silent_after And silent_after >= 0 Then
                 Do
                     read_byte()
                 Loop
             End If
             Do
-                send_frame(frame_number, frames(frame_number - 1), spoil)
-                spoil = False
+                send_frame(frame_number, frames(frame_number - 1), spoil_crc, spoil_block)
+                spoil_crc = False
+                spoil_block = False
                 reply = read_byte()
                 If reply = 24 Then Return ' CAN
             Loop Until reply = 6
@@ -172,13 +179,13 @@ Module LoggerStandIn
         Next
     End Sub
 
-    Private Sub send_frame(ByVal frame_number As Integer, ByVal payload As List(Of Byte), ByVal spoil As Boolean)
+    Private Sub send_frame(ByVal frame_number As Integer, ByVal payload As List(Of Byte), ByVal spoil_crc As Boolean, ByVal spoil_block As Boolean)
         Dim frame As New List(Of Byte)
         Dim crc As Integer = 0
 
         frame.Add(If(payload.Count = 1024, 2, 1)) ' STX or SOH
         frame.Add(frame_number And &HFF)
-        frame.Add(255 - (frame_number And &HFF))
+        frame.Add((255 - (frame_number And &HFF)) Xor If(spoil_block, 1, 0))
         frame.AddRange(payload)
 
         ' CRC-16, polynomial &H1021, start 0, over the payload only.
@@ -192,7 +199,7 @@ Module LoggerStandIn
                 End If
             Next
         Next
-        If spoil Then crc = crc Xor 1
+        If spoil_crc Then crc = crc Xor 1
         frame.Add(crc >> 8)
         frame.Add(crc And &HFF)
         port.Write(frame.ToArray(), 0, frame.Count)
