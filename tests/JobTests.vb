@@ -8,9 +8,7 @@ Public Class JobTests
     Public Sub StopDataCapture_SendsCanAndClosesTheFile()
         Using link As New LoggerLink(LoggerLink.Readings(), "--silent-after", "2")
             link.Form.chkXmodemType.Checked = False
-            link.Connect()
-            link.StartCapture()
-            LoggerLink.WaitFor(Function() link.Form.lblACK.Text = "2", 10, "two frames")
+            link.Capture_frames(2)
 
             link.Form.btnStartCapture.PerformClick()
             LoggerLink.WaitFor(Function() link.Form.btnStartCapture.Text = "Start Data Capture", 5, "the capture to stop")
@@ -53,9 +51,7 @@ Public Class JobTests
     Public Sub ClosingTheWindow_ClosesTheFileAndThePort()
         Using link As New LoggerLink(LoggerLink.Readings(), "--silent-after", "1")
             link.Form.chkXmodemType.Checked = False
-            link.Connect()
-            link.StartCapture()
-            LoggerLink.WaitFor(Function() link.Form.lblACK.Text = "1", 10, "one frame")
+            link.Capture_frames(1)
             Assert.False(link.Link_closed())
 
             link.Form.Close()

@@ -149,6 +149,15 @@ Public Class LoggerLink
     End Sub
 
     ''' <summary>
+    ''' Connects, starts a capture and waits until frames frames are ACKed.
+    ''' </summary>
+    Public Sub Capture_frames(ByVal frames As Integer)
+        Connect()
+        StartCapture()
+        WaitFor(Function() Form.lblACK.Text = frames.ToString(), 10, frames & " frames")
+    End Sub
+
+    ''' <summary>
     ''' Ends the pty link, so that the program's end of it can no longer be opened.
     ''' </summary>
     Public Sub Unlink()

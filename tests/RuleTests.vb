@@ -76,9 +76,7 @@ Public Class RuleTests
     <InlineData("18.5", 100, "--flash-overflow", "33Mb", False)>
     Public Sub HeaderBlock_ShowsBatteryAndFlashUsed(ByVal battery As String, ByVal count As Integer, ByVal flag As String, ByVal flash As String, ByVal low As Boolean)
         Using link As New LoggerLink(LoggerLink.Readings(count), "--battery", battery, flag, "--silent-after", "1")
-            link.Connect()
-            link.StartCapture()
-            LoggerLink.WaitFor(Function() link.Form.lblACK.Text = "1", 10, "the first frame")
+            link.Capture_frames(1)
 
             Assert.Equal(battery & "V", link.Form.lblBattery.Text)
             Assert.Equal(If(low, Color.Red, Color.Black), link.Form.lblBattery.ForeColor)
