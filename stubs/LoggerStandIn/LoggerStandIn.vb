@@ -9,9 +9,8 @@
 ''' READINGS holds a line per reading, in bar and degrees C: "yyyy-MM-dd HH:mm:ss P1 P2 T1 T2", or
 ''' without T1 and T2 for a 12-byte block; "dead" marks a dead sensor pair (P1/T1 or P2/T2).
 ''' --bad-crc N spoils the CRC of frame N the first time it is sent, --bad-block N the complement of
-''' its block number; --silent-after N answers
-''' nothing once frame N is sent (0: not even the request). Each byte received is printed as
-''' "RX n".
+''' its block number; --silent-after N answers nothing once frame N is sent (0: not even the
+''' request). Each byte received is printed as "RX n".
 ''' </summary>
 Module LoggerStandIn
     Dim port As SerialPort
