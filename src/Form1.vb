@@ -38,6 +38,7 @@ Public Class Form1
     Dim eflashbits1 As Byte
     Dim eflashbits2 As Byte
     Dim retries As Byte
+    Dim last_block As Byte
     Dim pollThread As Thread
 
     Private WithEvents Serialport As System.IO.Ports.SerialPort
@@ -324,14 +325,20 @@ Public Class Form1
                 ' file.
                 If rxbuffer(1) = Not (rxbuffer(2)) And (checksum = checksum_true) Then
 
-                    packet_number += 1
-                    ' The 5 subtracted covers the 3 header and 2 CRC bytes, so only payload bytes
-                    ' are counted.
-                    bytes_received += rxcount - 5
-                    lblBytes.Text = bytes_received
-                    lblPacketNo.Text = packet_number
-                    lblPkt.Text = packet_number
-                    process_packet()
+                    ' A block number equal to the last good one is the logger resending a block
+                    ' whose ACK it missed. It is acknowledged again but not counted or written
+                    ' twice.
+                    If packet_number = 0 Or rxbuffer(1) <> last_block Then
+                        last_block = rxbuffer(1)
+                        packet_number += 1
+                        ' The 5 subtracted covers the 3 header and 2 CRC bytes, so only payload
+                        ' bytes are counted.
+                        bytes_received += rxcount - 5
+                        lblBytes.Text = bytes_received
+                        lblPacketNo.Text = packet_number
+                        lblPkt.Text = packet_number
+                        process_packet()
+                    End If
 
                     Dim progress_bytes As Single = bytes_received
                     ' Progress is kept in tenths of a percent to match the bar's Maximum of 1000.
@@ -399,6 +406,7 @@ Public Class Form1
                     tmrMsec.Stop()
                     SerialPort1.Write(Chr(&H6))
                     tmrSeconds.Stop()
+                    started = False
                     pgbBytesReceived.Value = 0
                     lblComplete.Text = "COMPLETE"
                     If fileopen = True Then
@@ -863,6 +871,9 @@ Public Class Form1
 
             Catch ex As Exception
                 MsgBox("Problem opening file" & ex.Message)
+                If fileopen = True Then
+                    filewriter.Close()
+                End If
                 fileopen = False
             End Try
 
@@ -885,6 +896,7 @@ Public Class Form1
     ''' </summary>
     Public Sub stopCapture()
         sent_ack = Not (sent_nak = started = cancel)
+        started = False
         tmrSeconds.Stop() 'Stop the timing
         btnStartCapture.Text = "Start Data Capture" 'Change the name of the button)
         lblP1.Text = "-----.--"

@@ -5,15 +5,16 @@
 Public Class RuleTests
 
     <Theory>
-    <InlineData("--bad-crc")>
-    <InlineData("--bad-block")>
-    Public Sub BadFrame_IsNakedAndResentAndWrittenOnce(ByVal fault As String)
+    <InlineData("--bad-crc", 1)>
+    <InlineData("--bad-block", 1)>
+    <InlineData("--lost-ack", 0)>
+    Public Sub BadOrResentFrame_IsWrittenOnce(ByVal fault As String, ByVal naks As Integer)
         Using link As New LoggerLink(LoggerLink.Readings(), fault, "2")
             link.Form.chkXmodemType.Checked = False
             link.Download()
 
-            Assert.Equal("1", link.Form.lblNakCount.Text)
-            Assert.Equal(1, link.Received_bytes().Count(Function(b) b = 21))
+            Assert.Equal(naks.ToString(), link.Form.lblNakCount.Text)
+            Assert.Equal(naks, link.Received_bytes().Count(Function(b) b = 21))
             Dim lines() As String = link.Csv_lines()
             Assert.Equal(71, lines.Length)
             Assert.Equal(71, lines.Distinct().Count())

@@ -5,12 +5,13 @@
 ''' readings file: a 16-byte header block, then one data block per reading, padded with &amp;HFF.
 '''
 ''' Usage: mono LoggerStandIn.exe PORT READINGS [--psi] [--fahrenheit] [--battery VOLTS]
-'''        [--flash-overflow] [--bad-crc N] [--bad-block N] [--silent-after N]
+'''        [--flash-overflow] [--bad-crc N] [--bad-block N] [--lost-ack N] [--silent-after N]
 ''' READINGS holds a line per reading, in bar and degrees C: "yyyy-MM-dd HH:mm:ss P1 P2 T1 T2", or
 ''' without T1 and T2 for a 12-byte block; "dead" marks a dead sensor pair (P1/T1 or P2/T2).
 ''' --bad-crc N spoils the CRC of frame N the first time it is sent, --bad-block N the complement of
-''' its block number; --silent-after N answers nothing once frame N is sent (0: not even the
-''' request). Each byte received is printed as "RX n".
+''' its block number; --lost-ack N takes the first ACK of frame N as lost and sends the frame again;
+''' --silent-after N answers nothing once frame N is sent (0: not even the request). Each byte
+''' received is printed as "RX n".
 ''' </summary>
 Module LoggerStandIn
     Dim port As SerialPort
@@ -18,6 +19,7 @@ Module LoggerStandIn
     Dim block_lengths As New List(Of Integer)
     Dim bad_crc_frame As Integer = -1
     Dim bad_block_frame As Integer = -1
+    Dim lost_ack_frame As Integer = -1
     Dim silent_after As Integer = -1
 
     Sub Main(ByVal args() As String)
@@ -42,6 +44,9 @@ Module LoggerStandIn
                 Case "--bad-block"
                     i += 1
                     bad_block_frame = Integer.Parse(args(i))
+                Case "--lost-ack"
+                    i += 1
+                    lost_ack_frame = Integer.Parse(args(i))
                 Case "--silent-after"
                     i += 1
                     silent_after = Integer.Parse(args(i))
@@ -155,6 +160,7 @@ Module LoggerStandIn
             Loop
             Dim spoil_crc As Boolean = (frame_number = bad_crc_frame)
             Dim spoil_block As Boolean = (frame_number = bad_block_frame)
+            Dim lose_ack As Boolean = (frame_number = lost_ack_frame)
             If frame_number > silent_after And silent_after >= 0 Then
                 Do
                     read_byte()
@@ -166,6 +172,10 @@ Module LoggerStandIn
                 spoil_block = False
                 reply = read_byte()
                 If reply = 24 Then Return ' CAN
+                If reply = 6 And lose_ack Then
+                    lose_ack = False
+                    reply = 0
+                End If
             Loop Until reply = 6
         Next
 
