@@ -234,11 +234,11 @@ Public Class Form1
                 SerialPort1.DiscardInBuffer()
             Else
                 ' Appends whatever has arrived at rxcount. A frame may arrive over several events,
-                ' and mySub decides when it is whole.
+                ' and process_rxbuffer decides when it is whole.
                 rxcount += SerialPort1.Read(rxbuffer, rxcount, 1500)
-                ' DataReceived runs on a worker thread, so mySub is invoked onto the UI thread
-                ' because it touches labels, timers and the file writer.
-                lblP1.Invoke(New myDelegate(AddressOf mySub))
+                ' DataReceived runs on a worker thread, so process_rxbuffer is invoked onto the UI
+                ' thread because it touches labels, timers and the file writer.
+                lblP1.Invoke(New myDelegate(AddressOf process_rxbuffer))
             End If
 
         Catch ex As Exception
@@ -263,16 +263,16 @@ Public Class Form1
     ''' </summary>
     Public Function Calc_Checksum() As UInt16
         Dim temp As UInt16
-        Dim index2 As UInt16
+        Dim last_index As UInt16
         Dim Crc As UInt16
         Dim j As UInt16
 
         Crc = 0
-        index2 = xmodem_size - 3
+        last_index = xmodem_size - 3
 
         ' UInt16 shifts drop any bit pushed past bit 15, which keeps Crc within 16 bits without a
         ' mask.
-        For j = 3 To index2
+        For j = 3 To last_index
             temp = rxbuffer(j)
             temp = temp << 8
             Crc = Crc Xor temp
@@ -290,7 +290,7 @@ Public Class Form1
     End Function
 
 
-    Sub mySub()
+    Sub process_rxbuffer()
         Try
             ' A count past the frame size no longer lines up with a frame, so the buffer restarts
             ' from zero.
@@ -855,8 +855,8 @@ Public Class Form1
                     If chkXmodemType.Checked = True Then
                         SerialPort1.Write("c")
                         ' 1029 is 3 header bytes plus 1024 payload plus 2 CRC bytes, and 133 below
-                        ' is 3 + 128 + 2. mySub treats a frame as whole only at exactly this
-                        ' count, so the size must match the request character sent.
+                        ' is 3 + 128 + 2. process_rxbuffer treats a frame as whole only at exactly
+                        ' this count, so the size must match the request character sent.
                         xmodem_size = 1029
                     Else
                         SerialPort1.Write("C")
@@ -927,7 +927,7 @@ Public Class Form1
     ''' the last reply every second. With retries at 16, a stalled transfer gives up after 16
     ''' repeats and shows TIMEOUT.
     ''' </summary>
-    Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles tmrMsec.Tick
+    Private Sub tmrMsec_Tick(sender As Object, e As EventArgs) Handles tmrMsec.Tick
 
         If cancel Then
             If sent_CAN = True Then
