@@ -459,8 +459,8 @@ Public Class Form1
                 Dim hours As Byte
                 Dim seconds As Byte
                 Dim temp16bit As UInt16
-                Dim datetime As String
-                Dim timecalc As String
+                Dim csv_row As String
+                Dim field_text As String
 
                 ' Determine the length of this data block
                 If (block_type And &HC) = 0 Then
@@ -481,29 +481,29 @@ Public Class Form1
                 day = (temp16bit >> 11)
 
                 ' Format the date according to the selected date format
-                datetime = ""
+                csv_row = ""
                 Select Case cbbDateFormat.SelectedIndex
                     Case 0 ' month/day/year
-                        datetime = Format(month, "00") & "/" & Format(day, "00") & "/" & Format(year, "00")
+                        csv_row = Format(month, "00") & "/" & Format(day, "00") & "/" & Format(year, "00")
                     Case 1 ' day/month/year
-                        datetime = Format(day, "00") & "/" & Format(month, "00") & "/" & Format(year, "00")
+                        csv_row = Format(day, "00") & "/" & Format(month, "00") & "/" & Format(year, "00")
                     Case 2 ' year/month/day
-                        datetime = Format(year, "00") & "/" & Format(month, "00") & "/" & Format(day, "00")
+                        csv_row = Format(year, "00") & "/" & Format(month, "00") & "/" & Format(day, "00")
                 End Select
                 'print the date only if it is the last data block in the packet.  This prevents too frequent update of date field.
                 If block_index = 4 Then
-                    lblDate.Text = datetime
+                    lblDate.Text = csv_row
                 End If
 
                 'bytes 4,5,9 = time
                 hours = rxbuffer(packet_index + 3)
                 minutes = rxbuffer(packet_index + 4)
                 seconds = rxbuffer(packet_index + 8)
-                timecalc = Format(hours, "00") & ":" & Format(minutes, "00") & ":" & Format(seconds, "00")
-                datetime = datetime & "," & timecalc & ","
+                field_text = Format(hours, "00") & ":" & Format(minutes, "00") & ":" & Format(seconds, "00")
+                csv_row = csv_row & "," & field_text & ","
                 'print the time only if it is the last data block in the packet.  This prevents too frequent update of time field
                 If block_index = 4 Then
-                    lblTime.Text = timecalc
+                    lblTime.Text = field_text
                 End If
 
                 ' bytes 6,7,8 = p1
@@ -536,14 +536,14 @@ Public Class Form1
                     If punits = True Then
                         p1 = p1 * 14.503774
                     End If
-                    timecalc = Format(p1, "0.00")
+                    field_text = Format(p1, "0.00")
 
                 Else
                     ' p1 sample is dead so set the value to value to dash
-                    timecalc = "----.--"
+                    field_text = "----.--"
 
                 End If
-                datetime = datetime & timecalc & ","
+                csv_row = csv_row & field_text & ","
                 'print the pressure only if it is the last data block in the packet.  This prevents too frequent update of pressure fields
                 If block_index = 4 Then
                     ' change the label according to the selected pressure unit
@@ -552,7 +552,7 @@ Public Class Form1
                     Else
                         lblLabelP1.Text = "P1(bar)"
                     End If
-                    lblP1.Text = timecalc
+                    lblP1.Text = field_text
                 End If
 
                 ' bytes 10,11,12 = p2
@@ -580,13 +580,13 @@ Public Class Form1
                     If punits = True Then
                         p2 = p2 * 14.503774
                     End If
-                    timecalc = Format(p2, "0.00")
+                    field_text = Format(p2, "0.00")
 
                 Else
                     ' p2 is dead so set the format to dash
-                    timecalc = "----.--"
+                    field_text = "----.--"
                 End If
-                datetime = datetime & timecalc & ","
+                csv_row = csv_row & field_text & ","
                 'print the pressure only if it is the last data block in the packet.  This prevents too frequent update of pressure fields.
                 If block_index = 4 Then
                     ' change the label according to the selected pressure unit
@@ -595,7 +595,7 @@ Public Class Form1
                     Else
                         lblLabelP2.Text = "P2(bar)"
                     End If
-                    lblP2.Text = timecalc
+                    lblP2.Text = field_text
                 End If
 
 
@@ -622,14 +622,14 @@ Public Class Form1
                             t1 = t1 * 1.8
                             t1 += 32
                         End If
-                        timecalc = Format(t1, "0.00")
+                        field_text = Format(t1, "0.00")
 
                     Else
                         ' t1 is dead so set the format to dash
-                        timecalc = "--.--"
+                        field_text = "--.--"
 
                     End If
-                    datetime = datetime & timecalc & ","
+                    csv_row = csv_row & field_text & ","
                     'print the temperature only if it is the last data block in the packet.  This prevents too frequent update of temperature fields.
                     If block_index = 4 Then
                         ' change the label according to the selected temperature unit
@@ -638,7 +638,7 @@ Public Class Form1
                         Else
                             lblLabelT1.Text = "T1(C)"
                         End If
-                        lblT1.Text = timecalc
+                        lblT1.Text = field_text
                     End If
 
                     ' t2
@@ -661,14 +661,14 @@ Public Class Form1
                             t2 += 32
                         End If
 
-                        timecalc = Format(t2, "0.00")
+                        field_text = Format(t2, "0.00")
 
                     Else
                         ' t2 is dead so set the format to dash
-                        timecalc = "--.--"
+                        field_text = "--.--"
 
                     End If
-                    datetime = datetime & timecalc
+                    csv_row = csv_row & field_text
                     'print the temperature only if it is the last data block in the packet.  This prevents too frequent update of temperature fields
                     If block_index = 4 Then
                         ' change the label according to the selected temperature unit
@@ -677,7 +677,7 @@ Public Class Form1
                         Else
                             lblLabelT2.Text = "T2(C)"
                         End If
-                        lblT2.Text = timecalc
+                        lblT2.Text = field_text
                     End If
 
                 Else
@@ -691,11 +691,11 @@ Public Class Form1
                 End If
 
                 ' if the file is open, write the data to the file
-                datetime = datetime & vbCrLf
+                csv_row = csv_row & vbCrLf
                 ' Rows are written only while a capture file is open. Decoding and display still
                 ' happen otherwise.
                 If fileopen = True Then
-                    filewriter.Write(datetime)
+                    filewriter.Write(csv_row)
                 End If
 
 
