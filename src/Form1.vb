@@ -58,7 +58,7 @@ Public Class Form1
                 cbbCOMPorts.Enabled = True
                 btnConnect.Text = "Connect"
             Catch ex As Exception
-                MsgBox((ex.Message))
+                MsgBox(ex.Message)
             End Try
         End If
 
@@ -149,7 +149,7 @@ Public Class Form1
                     cbbCOMPorts.Enabled = True
                     btnConnect.Text = "Connect"
                 Catch ex As Exception
-                    MsgBox((ex.Message))
+                    MsgBox(ex.Message)
                 End Try
             End If
 
@@ -304,7 +304,6 @@ Public Class Form1
 
                 tmrMsec.Stop()
 
-                sent_ack = Not sent_nak
                 ' The first complete frame after a request restarts the packet count and the
                 ' elapsed-time clock.
                 If sent_C = True Then
@@ -356,9 +355,7 @@ Public Class Form1
                     tmrMsec.Interval = 1000
 
                     ' While cancelling, no ACK or NAK is sent; the timer tick sends CAN instead.
-                    If cancel = True Then
-                        sent_ack = Not sent_nak
-                    Else
+                    If cancel = False Then
                         System.Threading.Thread.Sleep(2)
                         sent_ack = True
                         sent_nak = False
@@ -372,9 +369,7 @@ Public Class Form1
                     rxcount = 0
                     tmrMsec.Interval = 1000
 
-                    If cancel = True Then
-                        sent_ack = Not sent_nak
-                    Else
+                    If cancel = False Then
                         System.Threading.Thread.Sleep(2)
                         sent_nak = True
                         sent_ack = False
@@ -391,7 +386,6 @@ Public Class Form1
                 ' Only a lone byte is examined as a control byte here. EOT gets an ACK and rearms
                 ' the one-second timeout, while ETB ends the whole transfer.
                 If rxbuffer(0) = &H4 Then ' final packet in sequence detected
-                    sent_ack = Not sent_nak
                     tmrMsec.Stop()
                     retries = 16
                     tmrMsec.Interval = 1000
@@ -402,7 +396,6 @@ Public Class Form1
                     SerialPort1.Write(Chr(&H6))
 
                 ElseIf rxbuffer(0) = &H17 Then ' data transfer done detected 
-                    sent_ack = Not sent_nak
                     tmrMsec.Stop()
                     SerialPort1.Write(Chr(&H6))
                     tmrSeconds.Stop()
@@ -763,9 +756,6 @@ Public Class Form1
             lblCurrentFlash.Text = Format(flashbattery / 1024, "0.0") & "Kb"
         End If
 
-        Dim batsample As Byte
-        batsample = rxbuffer(i + 6)
-
         ' Byte 7 is the battery voltage in tenths of a volt, so 125 shows 12.5V. Anything under
         ' 17.0V is shown red and bold.
         flashbattery = rxbuffer(i + 7)
@@ -805,8 +795,6 @@ Public Class Form1
             lblACK.Text = "0"
             lblNakCount.Text = "0"
             lblPkt.Text = "0"
-
-            ack_count = Not (nak_count = cancel)
 
             Try
                 results = FolderBrowserDialog1.ShowDialog()
@@ -895,7 +883,6 @@ Public Class Form1
     ''' stays open.
     ''' </summary>
     Public Sub stopCapture()
-        sent_ack = Not (sent_nak = started = cancel)
         started = False
         tmrSeconds.Stop() 'Stop the timing
         btnStartCapture.Text = "Start Data Capture" 'Change the name of the button)
